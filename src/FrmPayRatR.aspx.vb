@@ -6,7 +6,7 @@ Imports System.Web.UI.WebControls
 Imports InformationSecurityDefense
 Imports MyCoreTools
 Imports MyDBTools
-Imports MyDBTools.DBBaseTool '為了 ParameterCollection
+Imports ParameterCollection = MyDBTools.DBBaseTool.ParameterCollection '為了 ParameterCollection
 Imports MyExtensionsTools
 Imports MyWebTools
 Imports MySessionTools
