@@ -30,6 +30,7 @@ build() {
 }
 
 database() {
+    pg_lsclusters -h | grep -q '^15 main ' || pg_createcluster 15 main
     pg_ctlcluster 15 main start 2>/dev/null || pg_ctlcluster 15 main status >/dev/null
     su postgres -c "psql -q -v ON_ERROR_STOP=1" <<'SQL'
 DROP DATABASE IF EXISTS actpayee WITH (FORCE);
@@ -85,7 +86,7 @@ tests() {
     local runner log=$RUN/tests.log status
     runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
     set +e
-    mono "$runner" tests/bin/Debug/net48/Tests.dll | tee "$log"
+    SITE_URL="http://127.0.0.1:$PORT/UI.ActPayeeRpt.Web/" mono "$runner" tests/bin/Debug/net48/Tests.dll | tee "$log"
     status=${PIPESTATUS[0]}
     set -e
     sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$log" |
