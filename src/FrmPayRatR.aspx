@@ -1,4 +1,4 @@
-<%@ Page Inherits="UI.ActPayeeRpt.Web.FrmSeach" %>
+<%@ Page Inherits="UI.ActPayeeRpt.Web.FrmSeach" EnableEventValidation="false" %>
 <%@ Register TagPrefix="uc" TagName="UCSelect" Src="UCSelect.ascx" %>
 <%@ Register TagPrefix="uc" TagName="UCOrder" Src="UCSearch.ascx" %>
 <%@ Register TagPrefix="uc" TagName="UCGroup" Src="UCGroup.ascx" %>

@@ -1,6 +1,5 @@
 // The field pickers' moves (UCSelect, UCOrder, UCGroup). Each move returns how many options it moved.
-// A moved option is left unchosen: the server rebuilds the lists on every postback and would reject a
-// chosen option that it did not render in that list.
+// A moved option is left unchosen.
 
 // Moves the chosen options of lstFrom, or all of them, to the end of lstTo.
 function moveOpt(lstFrom, lstTo, blnAll) {

@@ -111,6 +111,13 @@ Public Class SearchPageTests
         Assert.Equal({"員工姓名|員工代碼", "加班員1|E101", "加班員10|E110"}, Site.Rows(objList.Html, "GridView1").Take(3))
     End Sub
 
+    <Fact>
+    Public Sub AFieldChosenAfterAMoveInThePickerIsListed()
+        Dim objList As Site.Reply = List("UCSelect1$LBSelect", "部門名稱", "UCSelect1$TBSelectFiled", "部門名稱,應付金額",
+                                         "UCGroup1$TBSelectFiled", "部門名稱", "UCOrder1$TBSelectFiled", "部門名稱")
+        Assert.Equal("部門名稱|應付金額", Site.Rows(objList.Html, "GridView1").First())
+    End Sub
+
     <Theory>
     <InlineData("btnList")>
     <InlineData("btnExport")>
