@@ -102,6 +102,13 @@ Public Class SearchPageTests
     End Sub
 
     <Fact>
+    Public Sub AFieldOutsideTheGroupIsShownBesideIt()
+        ' The default group is 員工代碼,員工姓名.
+        Assert.Equal({"部門名稱|員工代碼|應付金額", "人事室|E001|1000", "會計室|E002|5000"},
+                     Site.Rows(List("UCSelect1$TBSelectFiled", "部門名稱,員工代碼,應付金額").Html, "GridView1").Take(3))
+    End Sub
+
+    <Fact>
     Public Sub PickedFieldsComeBackInTheirNewOrderAndShapeTheListing()
         Dim objList As Site.Reply = List("UCSelect1$TBSelectFiled", "員工姓名,員工代碼", "UCOrder1$TBSelectFiled", "員工姓名",
                                          "UCGroup1$TBSelectFiled", "", "ctl_AcnDepCode", "D02")

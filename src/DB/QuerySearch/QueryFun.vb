@@ -8,7 +8,8 @@ Namespace Global.DB.QuerySearch.DAT
         ''' Turns the comma-separated field names of a picker into SQL, in the order given, from the
         ''' seaBaseFieldData rows of the category. Each field gives its seaFieldSQL. With parSelectFlag
         ''' it is named As [field name], so that the grid shows that name. With parGroupFlag a field
-        ''' that is not marked groupable is summed, so that the query suits its Group By. Names the
+        ''' that is not marked groupable is summed and any other one taken as its Max, so that the query
+        ''' suits its Group By whether the field is in the group or not. Names the
         ''' dictionary doesn't know are dropped; when none is left, the result is "".
         ''' </summary>
         Public Shared Function GetFieldSQLFrmDB(ByVal parSeaCateCode As String, ByVal parFieldNames As String, _
@@ -22,8 +23,8 @@ Namespace Global.DB.QuerySearch.DAT
                 For Each objRow As DataRow In dtField.Rows
                     If objRow("seaFieldName") = Trim(strName) Then
                         Dim strFieldSQL As String = objRow("seaFieldSQL")
-                        If parGroupFlag AndAlso objRow("seaGroupFlag") & "" <> "1" Then
-                            strFieldSQL = "Sum(" & strFieldSQL & ")"
+                        If parGroupFlag Then
+                            strFieldSQL = If(objRow("seaGroupFlag") & "" <> "1", "Sum(", "Max(") & strFieldSQL & ")"
                         End If
                         If parSelectFlag Then
                             strFieldSQL = strFieldSQL & " As [" & objRow("seaFieldName") & "]"
