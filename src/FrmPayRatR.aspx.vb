@@ -237,19 +237,19 @@ Partial Public Class FrmSeach
         ' An empty result from ToMyWesternDate leaves this test out. If only one date box is
         ' filled, the group holds a single test.
         If strDateAcdTrl <> "" Then
-            strDateCon = " [出差結束日期] <= @parAcdTrlSDate "
+            strDateCon = " [出差結束日期] >= @parAcdTrlSDate "
             objParam.Add(DBSQLTool.GetSqlParameter("@parAcdTrlSDate", strDateAcdTrl, SqlDbType.VarChar))
         End If
         strDateAcdTrl = ExtenDate.ToMyWesternDate(ctl_acdTrlEDate.Text)
         If strDateAcdTrl <> "" Then
             If strDateCon <> Nothing Then
-                strDateCon = strDateCon & " Or "
+                strDateCon = strDateCon & " And "
             End If
             strDateCon = strDateCon & " [出差起始日期] <= @parAcdTrlEDate "
             objParam.Add(DBSQLTool.GetSqlParameter("@parAcdTrlEDate", strDateAcdTrl, SqlDbType.VarChar))
         End If
-        ' The two travel-date tests are joined with Or, so they are wrapped in parentheses to stop
-        ' the Or from escaping the And chain of the other filters.
+        ' The travel-date tests keep the trips that overlap the range: ended on or after the start
+        ' date and started on or before the end date. They are wrapped in parentheses as one group.
         If strDateCon <> Nothing Then
             strWhere = strWhere & " And (" & strDateCon & ")"
         End If

@@ -88,11 +88,13 @@ Public Class SearchPageTests
         Assert.Equal((strHeader & ";" & parRows).Split(";"c), ListAllMonths("ctl_AcnSubKind", parKind))
     End Sub
 
-    <Fact>
-    Public Sub BothTravelDatesAreOneConditionBesideTheOthers()
-        ' End date on or before 2024/03/06, or start date on or before 2024/03/10, in unit D01 alone.
-        Assert.Equal({strHeader, "E001|王小明|1000"},
-                     ListAllMonths("ctl_AcnDepCode", "D01", "ctl_acdTrlSDate", "1130306", "ctl_acdTrlEDate", "113/03/10"))
+    <Theory>
+    <InlineData("113/04/02", "1130410", "E001|王小明|600;E003|陳美玲|800")>
+    <InlineData("1130405", "", "E001|王小明|600")>
+    Public Sub TravelDatesKeepTheTripsThatOverlapTheRange(ByVal parStart As String, ByVal parEnd As String, ByVal parRows As String)
+        ' Unit D01's trips run 2024/03/05-03/06, 04/01-04/02 and 04/10-04/12.
+        Assert.Equal((strHeader & ";" & parRows).Split(";"c),
+                     ListAllMonths("ctl_AcnDepCode", "D01", "ctl_acdTrlSDate", parStart, "ctl_acdTrlEDate", parEnd))
     End Sub
 
     <Fact>
