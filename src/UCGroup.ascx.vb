@@ -128,8 +128,8 @@ Public Class UCGroup
             ' Each one rewrites the hidden field only when its script function returns a positive
             ' count.
             Me.BtnMoveTop.Attributes.Add("onclick", "if(putUpEnd(document.all." & LBSelect.ClientID & ")>0) document.all." & TBSelectFiled.ClientID & ".value=getSeleOptVal(document.all." & LBSelect.ClientID & ",true);")
-            Me.BtnMoveDwn.Attributes.Add("onclick", "if(putUp(document.all." & LBSelect.ClientID & ")>0) document.all." & TBSelectFiled.ClientID & ".value=getSeleOptVal(document.all." & LBSelect.ClientID & ",true);")
-            Me.BtnMoveUp.Attributes.Add("onclick", "if(putDn(document.all." & LBSelect.ClientID & ")>0) document.all." & TBSelectFiled.ClientID & ".value=getSeleOptVal(document.all." & LBSelect.ClientID & ",true);")
+            Me.BtnMoveDwn.Attributes.Add("onclick", "if(putDn(document.all." & LBSelect.ClientID & ")>0) document.all." & TBSelectFiled.ClientID & ".value=getSeleOptVal(document.all." & LBSelect.ClientID & ",true);")
+            Me.BtnMoveUp.Attributes.Add("onclick", "if(putUp(document.all." & LBSelect.ClientID & ")>0) document.all." & TBSelectFiled.ClientID & ".value=getSeleOptVal(document.all." & LBSelect.ClientID & ",true);")
             Me.BtnMoveBtn.Attributes.Add("onclick", "if(putDnEnd(document.all." & LBSelect.ClientID & ")>0) document.all." & TBSelectFiled.ClientID & ".value=getSeleOptVal(document.all." & LBSelect.ClientID & ",true);")
 
             Me.BtnMoveAllLeft.Attributes.Add("onclick", "if(moveOpt(document.all." & LBUnSelect.ClientID & ",document.all." & LBSelect.ClientID & ",true)>0) document.all." & TBSelectFiled.ClientID & ".value=getSeleOptVal(document.all." & LBSelect.ClientID & ",true);")

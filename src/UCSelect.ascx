@@ -6,8 +6,8 @@
     <tr>
       <td>
         <input type="button" id="BtnMoveTop" runat="server" value="移至最上" /><br />
-        <input type="button" id="BtnMoveDwn" runat="server" value="上移" /><br />
-        <input type="button" id="BtnMoveUp" runat="server" value="下移" /><br />
+        <input type="button" id="BtnMoveUp" runat="server" value="上移" /><br />
+        <input type="button" id="BtnMoveDwn" runat="server" value="下移" /><br />
         <input type="button" id="BtnMoveBtn" runat="server" value="移至最下" />
       </td>
       <td><asp:ListBox ID="LBSelect" runat="server" SelectionMode="Multiple" Rows="8" Width="130px" /></td>

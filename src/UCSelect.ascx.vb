@@ -133,11 +133,11 @@ Partial Class UCSelect
                 LBSelect.ClientID & ")>0) document.all." & _
                 TBSelectFiled.ClientID & ".value=getSeleOptVal(document.all." & _
                 LBSelect.ClientID & ",true);")
-            BtnMoveDwn.Attributes.Add("onclick", "if(putUp(document.all." & _
+            BtnMoveDwn.Attributes.Add("onclick", "if(putDn(document.all." & _
                 LBSelect.ClientID & ")>0) document.all." & _
                 TBSelectFiled.ClientID & ".value=getSeleOptVal(document.all." & _
                 LBSelect.ClientID & ",true);")
-            BtnMoveUp.Attributes.Add("onclick", "if(putDn(document.all." & _
+            BtnMoveUp.Attributes.Add("onclick", "if(putUp(document.all." & _
                 LBSelect.ClientID & ")>0) document.all." & _
                 TBSelectFiled.ClientID & ".value=getSeleOptVal(document.all." & _
                 LBSelect.ClientID & ",true);")

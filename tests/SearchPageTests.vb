@@ -32,6 +32,12 @@ Public Class SearchPageTests
         Assert.Equal("3", Site.Options(strHtml, "ctl_EMonth", True))
         Assert.Equal("", Site.Options(strHtml, "ctl_AcnDepCode", True))
         Assert.DoesNotContain("disabled", Site.Tag(strHtml, "ctl_AcnDepCode") & Site.Tag(strHtml, "ctl_acnEmpName"))
+        For Each strPicker As String In {"UCSelect1", "UCOrder1", "UCGroup1"}
+            Dim strUp As String = Site.Tag(strHtml, strPicker & "_BtnMoveUp"), strDown As String = Site.Tag(strHtml, strPicker & "_BtnMoveDwn")
+            Assert.Equal({"上移", "下移"}, {Site.Attr(strUp, "value"), Site.Attr(strDown, "value")})
+            Assert.Contains("onclick=""if(putUp(", strUp)
+            Assert.Contains("onclick=""if(putDn(", strDown)
+        Next
     End Sub
 
     <Theory>
