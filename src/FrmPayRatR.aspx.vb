@@ -161,7 +161,7 @@ Partial Public Class FrmSeach
         Dim strOrder As String = UCOrder1.SelectFieldVal
         Dim strGroup As String = UCGroup1.SelectFieldVal
         Dim strWhere As String = ""
-        Dim intOutlayYear As String = "0"
+        Dim strOutlayYear As String = "0"
         Dim strPlanCode As String = ctl_acvPlanCode.SelectedValue
         Dim strOutlayCode As String = ctl_acvOutlayCode.SelectedValue
 
@@ -169,14 +169,14 @@ Partial Public Class FrmSeach
         ' value without a colon is used whole as the code, and the year stays "0". Val turns a
         ' non-numeric prefix into 0, which leaves the year filter off.
         If strPlanCode.IndexOf(":") >= 0 Then
-            intOutlayYear = CStr(Val(strPlanCode.Split(New Char() {":"c})(0)))
+            strOutlayYear = CStr(Val(strPlanCode.Split(New Char() {":"c})(0)))
             strPlanCode = strPlanCode.Split(New Char() {":"c})(1)
         End If
 
         ' The outlay value is read after the plan value, so when both carry a year, the outlay
         ' year replaces the plan year.
         If strOutlayCode.IndexOf(":") >= 0 Then
-            intOutlayYear = CStr(Val(strOutlayCode.Split(New Char() {":"c})(0)))
+            strOutlayYear = CStr(Val(strOutlayCode.Split(New Char() {":"c})(0)))
             strOutlayCode = strOutlayCode.Split(New Char() {":"c})(1)
         End If
 
@@ -218,9 +218,9 @@ Partial Public Class FrmSeach
         End If
 
         ' The year filter is added only for a positive year, so "0" means no year filter.
-        If CDbl(intOutlayYear) > 0 Then
+        If CDbl(strOutlayYear) > 0 Then
             strWhere = strWhere & " And [科目年度別] = @parAcvOutlayYear "
-            objParam.Add(DBSQLTool.GetSqlParameter("@parAcvOutlayYear", intOutlayYear, SqlDbType.SmallInt))
+            objParam.Add(DBSQLTool.GetSqlParameter("@parAcvOutlayYear", strOutlayYear, SqlDbType.SmallInt))
         End If
         If strPlanCode <> Nothing Then
             strWhere = strWhere & " And [計畫代碼] = @parAcvPlanCode "
@@ -256,18 +256,18 @@ Partial Public Class FrmSeach
 
         ' The grouping flag goes into the select and order translation, so those columns are built
         ' to suit a Group By. The group list itself is translated without it.
-        Dim strGroupFlag As Boolean
+        Dim blnGroupFlag As Boolean
         If strGroup <> Nothing Then
-            strGroupFlag = True
+            blnGroupFlag = True
         Else
-            strGroupFlag = False
+            blnGroupFlag = False
         End If
 
         ' 取得欄位中文轉英, 要使用 Group by 的資料
 
-        strSelect = QueryFun.GetFieldSQLFrmDB(strDefSeaCateCode, strSelect, strGroupFlag, True)
+        strSelect = QueryFun.GetFieldSQLFrmDB(strDefSeaCateCode, strSelect, blnGroupFlag, True)
         If strOrder <> Nothing Then
-            strOrder = QueryFun.GetFieldSQLFrmDB(strDefSeaCateCode, strOrder, strGroupFlag, False)
+            strOrder = QueryFun.GetFieldSQLFrmDB(strDefSeaCateCode, strOrder, blnGroupFlag, False)
         End If
 
         If strGroup <> Nothing Then
