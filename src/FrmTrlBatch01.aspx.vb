@@ -50,36 +50,35 @@ Public Class FrmTrlBatch01
         ' Inputs:  一至三位的整数
         ' Returns: 大写字符串
         Dim arrWS As String() = {"○", "一", "二", "三", "四", "五", "六", "七", "八", "九"}
-        Dim intNum As Integer = parNum
-        Dim arrS As String = ""
+        Dim strResult As String = ""
 
-        Dim intBit_H As Integer = intNum \ 100  '百位
-        Dim intResidue As Integer = intNum - 100 * intBit_H
+        Dim intBit_H As Integer = parNum \ 100  '百位
+        Dim intResidue As Integer = parNum - 100 * intBit_H
         Dim intBit_T As Integer = intResidue \ 10  '十位
         Dim intBit_SS As Integer = intResidue - 10 * intBit_T
 
         If intBit_H > 0 Then
-            arrS = arrWS(intBit_H) & "百"
+            strResult = arrWS(intBit_H) & "百"
         End If
 
         ' ○ is written only between a hundreds digit and a nonzero units digit. So 105 gives 一百○五,
         ' while 100 gives 一百.
         If intBit_T = 0 Then
             If intBit_H <> 0 And intBit_SS <> 0 Then
-                arrS = arrS & arrWS(intBit_T) & arrWS(intBit_SS)
+                strResult = strResult & arrWS(intBit_T) & arrWS(intBit_SS)
             ElseIf intBit_H = 0 And intBit_SS <> 0 Then
-                arrS = arrS & arrWS(intBit_SS)
+                strResult = strResult & arrWS(intBit_SS)
             End If
         Else
             If intBit_SS <> 0 Then
-                arrS = arrS & arrWS(intBit_T) & "十" & arrWS(intBit_SS)
+                strResult = strResult & arrWS(intBit_T) & "十" & arrWS(intBit_SS)
             Else
                 ' For example, 20 gives 二十 and 110 gives 一百一十.
-                arrS = arrS & arrWS(intBit_T) & "十"
+                strResult = strResult & arrWS(intBit_T) & "十"
             End If
         End If
 
-        Return arrS
+        Return strResult
     End Function
 
 End Class
