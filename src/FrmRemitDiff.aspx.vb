@@ -15,7 +15,7 @@ Public Class FrmRemitDiff
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.intAceYear = CType(Request("aceYear"), Integer)
         Me.intAceNo = CType(Request("aceNo"), Integer)
-        Me.strAceKind = CType(Request("acekind"), String)
+        Me.strAceKind = Request("acekind")
         Dim dtTrlDiff As DataTable
         ' Only acekind "1" or "2" produces an export; any other value, or none, ends the request
         ' with no output.
